@@ -1105,7 +1105,7 @@ Public Class Conversions
         Dim _Return As Double = 0
         ' A zero diameter gives infinity, or NaN when Flow is also 0, rather than an exception.
         ' The result is not rounded.
-        _Return = 21.22 * Flow / DiameterOfPipe
+        _Return = 21.22 * Flow / (DiameterOfPipe * DiameterOfPipe)
         Return _Return
     End Function
 

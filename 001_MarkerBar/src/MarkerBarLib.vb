@@ -103,7 +103,7 @@ Partial Public Class MarkerBar
                             BarMarker1.ToolTip = mBarMarker1Value
                         End If
                         If mBarMarker1Value < Min Then
-                            BarMarker1.Margin = New Thickness(0, 0, 0, ((Min) * xScale))
+                            BarMarker1.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker1.Margin = New Thickness(0, 0, 0, ((mBarMarker1Value - Min) * xScale))
                         End If
@@ -113,7 +113,7 @@ Partial Public Class MarkerBar
                             BarMarker2.ToolTip = mBarMarker2Value
                         End If
                         If mBarMarker2Value < Min Then
-                            BarMarker2.Margin = New Thickness(0, 0, 0, ((Min) * xScale))
+                            BarMarker2.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker2.Margin = New Thickness(0, 0, 0, ((mBarMarker2Value - Min) * xScale))
                         End If
@@ -123,7 +123,7 @@ Partial Public Class MarkerBar
                             BarMarker3.ToolTip = mBarMarker3Value
                         End If
                         If mBarMarker3Value < Min Then
-                            BarMarker3.Margin = New Thickness(0, 0, 0, ((Min) * xScale))
+                            BarMarker3.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker3.Margin = New Thickness(0, 0, 0, ((mBarMarker3Value - Min) * xScale))
                         End If
@@ -133,7 +133,7 @@ Partial Public Class MarkerBar
                             BarMarker4.ToolTip = mBarMarker4Value
                         End If
                         If mBarMarker4Value < Min Then
-                            BarMarker4.Margin = New Thickness(0, 0, 0, ((Min) * xScale))
+                            BarMarker4.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker4.Margin = New Thickness(0, 0, 0, ((mBarMarker4Value - Min) * xScale))
                         End If
@@ -157,7 +157,7 @@ Partial Public Class MarkerBar
                             BarMarker1.ToolTip = mBarMarker1Value
                         End If
                         If mBarMarker1Value < Min Then
-                            BarMarker1.Margin = New Thickness(((Min) * xScale), 0, 0, 0)
+                            BarMarker1.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker1.Margin = New Thickness(((mBarMarker1Value - Min) * xScale), 0, 0, 0)
                         End If
@@ -167,7 +167,7 @@ Partial Public Class MarkerBar
                             BarMarker2.ToolTip = mBarMarker2Value
                         End If
                         If mBarMarker2Value < Min Then
-                            BarMarker2.Margin = New Thickness(((Min) * xScale), 0, 0, 0)
+                            BarMarker2.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker2.Margin = New Thickness(((mBarMarker2Value - Min) * xScale), 0, 0, 0)
                         End If
@@ -177,7 +177,7 @@ Partial Public Class MarkerBar
                             BarMarker3.ToolTip = mBarMarker3Value
                         End If
                         If mBarMarker3Value < Min Then
-                            BarMarker3.Margin = New Thickness(((Min) * xScale), 0, 0, 0)
+                            BarMarker3.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker3.Margin = New Thickness(((mBarMarker3Value - Min) * xScale), 0, 0, 0)
                         End If
@@ -187,7 +187,7 @@ Partial Public Class MarkerBar
                             BarMarker4.ToolTip = mBarMarker4Value
                         End If
                         If mBarMarker4Value < Min Then
-                            BarMarker4.Margin = New Thickness(((Min) * xScale), 0, 0, 0)
+                            BarMarker4.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker4.Margin = New Thickness(((mBarMarker4Value - Min) * xScale), 0, 0, 0)
                         End If
@@ -213,7 +213,7 @@ Partial Public Class MarkerBar
                         If mBarMarker1Value < Min Then
                             ' This uses the top margin because VerticalAlignment is Top in Reverse
                             ' mode, so the bar grows downward from the top edge.
-                            BarMarker1.Margin = New Thickness(0, ((Min) * xScale), 0, 0)
+                            BarMarker1.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker1.Margin = New Thickness(0, ((mBarMarker1Value - Min) * xScale), 0, 0)
                         End If
@@ -223,7 +223,7 @@ Partial Public Class MarkerBar
                             BarMarker2.ToolTip = mBarMarker2Value
                         End If
                         If mBarMarker2Value < Min Then
-                            BarMarker2.Margin = New Thickness(0, ((Min) * xScale), 0, 0)
+                            BarMarker2.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker2.Margin = New Thickness(0, ((mBarMarker2Value - Min) * xScale), 0, 0)
                         End If
@@ -233,7 +233,7 @@ Partial Public Class MarkerBar
                             BarMarker3.ToolTip = mBarMarker3Value
                         End If
                         If mBarMarker3Value < Min Then
-                            BarMarker3.Margin = New Thickness(0, ((Min) * xScale), 0, 0)
+                            BarMarker3.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker3.Margin = New Thickness(0, ((mBarMarker3Value - Min) * xScale), 0, 0)
                         End If
@@ -243,7 +243,7 @@ Partial Public Class MarkerBar
                             BarMarker4.ToolTip = mBarMarker4Value
                         End If
                         If mBarMarker4Value < Min Then
-                            BarMarker4.Margin = New Thickness(0, ((Min) * xScale), 0, 0)
+                            BarMarker4.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker4.Margin = New Thickness(0, ((mBarMarker4Value - Min) * xScale), 0, 0)
                         End If
@@ -267,7 +267,7 @@ Partial Public Class MarkerBar
                         If mBarMarker1Value < Min Then
                             ' This uses the right margin because HorizontalAlignment is Right in
                             ' Reverse mode, so the bar grows leftward from the right edge.
-                            BarMarker1.Margin = New Thickness(0, 0, ((Min) * xScale), 0)
+                            BarMarker1.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker1.Margin = New Thickness(0, 0, ((mBarMarker1Value - Min) * xScale), 0)
                         End If
@@ -277,7 +277,7 @@ Partial Public Class MarkerBar
                             BarMarker2.ToolTip = mBarMarker2Value
                         End If
                         If mBarMarker2Value < Min Then
-                            BarMarker2.Margin = New Thickness(0, 0, ((Min) * xScale), 0)
+                            BarMarker2.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker2.Margin = New Thickness(0, 0, ((mBarMarker2Value - Min) * xScale), 0)
                         End If
@@ -287,7 +287,7 @@ Partial Public Class MarkerBar
                             BarMarker3.ToolTip = mBarMarker3Value
                         End If
                         If mBarMarker3Value < Min Then
-                            BarMarker3.Margin = New Thickness(0, 0, ((Min) * xScale), 0)
+                            BarMarker3.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker3.Margin = New Thickness(0, 0, ((mBarMarker3Value - Min) * xScale), 0)
                         End If
@@ -297,7 +297,7 @@ Partial Public Class MarkerBar
                             BarMarker4.ToolTip = mBarMarker4Value
                         End If
                         If mBarMarker4Value < Min Then
-                            BarMarker4.Margin = New Thickness(0, 0, ((Min) * xScale), 0)
+                            BarMarker4.Margin = New Thickness(0, 0, 0, 0)
                         Else
                             BarMarker4.Margin = New Thickness(0, 0, ((mBarMarker4Value - Min) * xScale), 0)
                         End If
@@ -961,10 +961,11 @@ Partial Public Class MarkerBar
             sfd.Filter = "image (.bmp)|*.bmp"
             If sfd.ShowDialog() = True Then
                 Dim filename As String = sfd.FileName
-                ' The pixel size is the render size plus 10 each way, so a 60 x 300 control gives
-                ' a 70 x 310 bitmap at the default 96 dpi. SaveRTBAsPNG writes PNG-encoded bytes;
-                ' the dialog only sets the file name and extension.
-                Dim bmp As New RenderTargetBitmap(Me.RenderSize.Width + 10I, Me.RenderSize.Height + 10I, dpi, dpi, PixelFormats.Pbgra32)
+                ' The pixel size is the render size plus 10 each way, scaled by dpi / 96, so a 60 x
+                ' 300 control gives a 70 x 310 bitmap at the default 96 dpi and 140 x 620 at 192.
+                ' SaveRTBAsPNG writes PNG-encoded bytes; the dialog only sets the file name and
+                ' extension.
+                Dim bmp As New RenderTargetBitmap((Me.RenderSize.Width + 10I) * dpi / 96, (Me.RenderSize.Height + 10I) * dpi / 96, dpi, dpi, PixelFormats.Pbgra32)
                 bmp.Render(Me)
                 SaveRTBAsPNG(bmp, filename)
             End If
@@ -974,7 +975,7 @@ Partial Public Class MarkerBar
     End Sub
     Public Sub SaveAsBMP(filename As String, Optional ByVal dpi As Integer = 96)
         Try
-            Dim bmp As New RenderTargetBitmap(Me.RenderSize.Width + 10I, Me.RenderSize.Height + 10I, dpi, dpi, PixelFormats.Pbgra32)
+            Dim bmp As New RenderTargetBitmap((Me.RenderSize.Width + 10I) * dpi / 96, (Me.RenderSize.Height + 10I) * dpi / 96, dpi, dpi, PixelFormats.Pbgra32)
             bmp.Render(Me)
             SaveRTBAsPNG(bmp, filename)
         Catch ex As Exception
@@ -1011,19 +1012,18 @@ Partial Public Class MarkerBar
             txtBlock.FontStretch = mBarTextStretch
 
             If Not mBarOrientation Then
-                ' IsVisible is used as the test for whether txtBlock is already in G1. Alignment
-                ' is set and the block added only on that first call; later calls just replace
-                ' Text.
-                If Not txtBlock.IsVisible Then txtBlock.HorizontalAlignment = HorizontalAlignment.Center
-                If Not txtBlock.IsVisible Then txtBlock.VerticalAlignment = VerticalAlignment.Center
+                ' Alignment is set and the block added only while txtBlock is not yet in G1; later
+                ' calls just replace Text.
+                If Not G1.Children.Contains(txtBlock) Then txtBlock.HorizontalAlignment = HorizontalAlignment.Center
+                If Not G1.Children.Contains(txtBlock) Then txtBlock.VerticalAlignment = VerticalAlignment.Center
                 ' Vertical bars get one character per line.
                 txtBlock.Text = SetVerticalText(TextValue)
-                If Not txtBlock.IsVisible Then G1.Children.Add(txtBlock)
+                If Not G1.Children.Contains(txtBlock) Then G1.Children.Add(txtBlock)
             Else
-                If Not txtBlock.IsVisible Then txtBlock.HorizontalAlignment = HorizontalAlignment.Center
-                If Not txtBlock.IsVisible Then txtBlock.VerticalAlignment = VerticalAlignment.Center
+                If Not G1.Children.Contains(txtBlock) Then txtBlock.HorizontalAlignment = HorizontalAlignment.Center
+                If Not G1.Children.Contains(txtBlock) Then txtBlock.VerticalAlignment = VerticalAlignment.Center
                 txtBlock.Text = TextValue
-                If Not txtBlock.IsVisible Then G1.Children.Add(txtBlock)
+                If Not G1.Children.Contains(txtBlock) Then G1.Children.Add(txtBlock)
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical)
@@ -1031,8 +1031,8 @@ Partial Public Class MarkerBar
     End Sub
     Public Sub RemoveTextValue()
         On Error Resume Next
-        ' The block is removed only while it is visible.
-        If txtBlock.IsVisible Then G1.Children.Remove(txtBlock)
+        ' The block is removed only while it is in G1.
+        If G1.Children.Contains(txtBlock) Then G1.Children.Remove(txtBlock)
     End Sub
     Private Function SetVerticalText(ByVal VText As String) As String
         On Error Resume Next
@@ -1118,8 +1118,8 @@ Partial Public Class MarkerBar
     End Sub
     Public Sub SetBarData(ByVal BarValue As Double, ByVal BarColor As Brush, Optional BarName As String = "")
         Try
-            ' This needs the three columns that SetUpTable adds on the first BarChart call. The
-            ' new row is not drawn until BarChart runs again.
+            ' The new row is not drawn until BarChart runs again.
+            If BarTable.Columns.Count = 0 Then SetUpTable()
             BarTable.Rows.Add(New Object() {BarValue, BarColor, BarName})
             ' bottomMargin and CShowBarText are shared by all bars, so the name of the last row
             ' added decides them. 75 px leaves room for names under the bars; 60 px is enough when
@@ -1182,19 +1182,16 @@ Partial Public Class MarkerBar
                 Maximum = FindMaxDataTableValue(BarTable)
             End If
 
-            ' Columns are created lazily here, and SetBarData cannot add rows until this has run
-            ' once.
+            ' Columns are created lazily here or in SetBarData, whichever runs first.
             If BarTable.Columns.Count = 0 Then SetUpTable()
             ' With no rows the method exits before touching G1, so whatever chart was drawn last
             ' stays on screen.
             If BarTable.Rows.Count = 0 Then Exit Sub
+            ' This removes the G2 appended last time before appending the new one, so each redraw
+            ' replaces the previous chart instead of stacking another.
+            If G2 IsNot Nothing Then G1.Children.Remove(G2)
             G2 = New Grid
             G3 = New Grid
-            ' The XAML gives G1 six children at indices 0 to 5, and this removes whatever sits at
-            ' index 5 before appending the new G2. On later calls that child is the G2 appended
-            ' last time, as long as nothing was inserted ahead of it. So each redraw replaces the
-            ' previous chart instead of stacking another.
-            G1.Children.RemoveAt(5)
             G1.Children.Add(G2)
             ' G2 must be in the tree and laid out before DrawXYAxis runs. Every axis, grid and
             ' label position comes from G2.ActualWidth and G2.ActualHeight, which stay 0 until a
@@ -1250,18 +1247,17 @@ Partial Public Class MarkerBar
                 rect1.VerticalAlignment = VerticalAlignment.Bottom
                 ' ScaleH reduces to plot height / (Max - Min). If G3 is 300 px tall with top 40
                 ' and bottom 60, 200 px remain, so a range of 0 to 100 gives 2 px per unit and a
-                ' value of 40 draws an 80 px bar. A value below Min gives a negative Height, which
-                ' WPF rejects with an exception; the Catch shows it and the remaining bars are not
-                ' drawn.
-                rect1.Height = (CDbl(DR(0)) - Min) * ScaleH
+                ' value of 40 draws an 80 px bar. A value below Min draws no bar.
+                rect1.Height = Math.Max(0, (CDbl(DR(0)) - Min) * ScaleH)
                 rect1.Width = Double.NaN
                 ' The bottom margin lifts each bar so its base sits on the baseline at G2 height -
                 ' bottomMargin. The top margin makes a bar at Max end exactly on the top grid
                 ' line.
                 rect1.Margin = New Thickness(CSpaceBetweenBars, topMargin, CSpaceBetweenBars, bottomMargin)
-                ' The tooltip reads as name and value, e.g. "Bar1 40". Bar_MouseLeftButtonDown
-                ' sends this text, so with BarToolTip off a click reports Nothing.
-                If CBarShowToolTip Then rect1.ToolTip = (DR(2).ToString()) & " " & (DR(0).ToString())
+                ' The tag and tooltip read as name and value, e.g. "Bar1 40". Bar_MouseLeftButtonDown
+                ' sends the tag, so a click reports it with BarToolTip on or off.
+                rect1.Tag = (DR(2).ToString()) & " " & (DR(0).ToString())
+                If CBarShowToolTip Then rect1.ToolTip = rect1.Tag
 
                 SetBarEvents(rect1)
 
@@ -1563,8 +1559,8 @@ Partial Public Class MarkerBar
         If CBarClickEvent Then
             Dim clickedRect = (TryCast(sender, Rectangle))
             ' ChartBarValue is Shared, so a handler receives clicks from every MarkerBar instance.
-            ' The payload is the bar's ToolTip, which is only set when BarToolTip is on.
-            RaiseEvent ChartBarValue(clickedRect.ToolTip)
+            ' The payload is the bar's Tag, its name and value.
+            RaiseEvent ChartBarValue(clickedRect.Tag)
         End If
     End Sub
     Public Sub ChangeAllBarColors(BrushColor As Media.Brush)
@@ -1935,7 +1931,7 @@ Partial Public Class MarkerBar
         Set(ByVal value As Boolean)
             CShowChartLegend = value
             ' This makes room for the legend; ChartLegend derives the box width from this margin.
-            rightMargin = 120
+            rightMargin = If(value, 120, 5)
             RunOnDesign()
         End Set
 

@@ -20,15 +20,16 @@ Public Module Ping_Host
             Dim buffer As Byte() = System.Text.Encoding.ASCII.GetBytes(data)
             Dim timeout As Integer = Time_Out
             Dim pingResult As PingReply = pinger.Send(Host_Name, timeout, buffer, options)
+            pinger.Dispose()
 
             If (pingResult.Status = IPStatus.Success) Then
                 Reply = "(Address: " & pingResult.Address.ToString() & ")" & _
                     " (RoundTrip time: " & pingResult.RoundtripTime & ")" & _
-                    " (Time to live: " & pingResult.Options.Ttl & ")" & _
+                    " (Time to live: " & pingResult.Options?.Ttl & ")" & _
                     " (Buffer size: " & pingResult.Buffer.Length & ")"
                 ReplyAddress = pingResult.Address.ToString()
                 ReplyRoundtripTime = pingResult.RoundtripTime
-                ReplyTTL = pingResult.Options.Ttl
+                ReplyTTL = If(pingResult.Options Is Nothing, "", CStr(pingResult.Options.Ttl))
                 ReplyBuffer = pingResult.Buffer.Length
             Else
                 If (pingResult.Status = IPStatus.TimedOut) Then
@@ -141,6 +142,7 @@ Public Module Ping_Host
             End If
             Return Reply
         Catch ex As Exception
+            PingError = ex.Message
             MsgBox(ex.Message, MsgBoxStyle.Critical)
             Return 0
         End Try

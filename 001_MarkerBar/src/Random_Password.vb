@@ -50,6 +50,7 @@ Public Module Random_Password
             Next
         End If
 
+        rng.Dispose()
         Return New String(resChars)
     End Function
 

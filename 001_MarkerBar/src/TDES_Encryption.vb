@@ -14,7 +14,7 @@ Public Module TDES_Encryption
             alg.Key = pdb.CryptDeriveKey(algname, alghashname, 128, New Byte(7) {})
 
             ' Create an encryption stream to a memory stream.
-            Dim ms As New IO.MemoryStream(value.Length * 2 - 1)
+            Dim ms As New IO.MemoryStream()
             Dim cs As New CryptoStream(ms, alg.CreateEncryptor, CryptoStreamMode.Write)
 
             ' Convert the string into a byte array.
@@ -35,6 +35,7 @@ Public Module TDES_Encryption
             ' Clean up.
             cs.Close()
             cs.Dispose()
+            alg.Dispose()
 
             ' Convert the encrypted data to
             ' a base64-encoded string.
@@ -77,6 +78,7 @@ Public Module TDES_Encryption
             ' Clean up.
             cs.Close()
             cs.Dispose()
+            alg.Dispose()
 
             ' Convert the decrypted data to
             ' a UTF-8 string.

@@ -51,7 +51,7 @@ Public Class ConversionsTests
 
     <Fact>
     Public Sub VelocityOfWaterInAPipe_BothFormulas()
-        Assert.Equal(1061.0, Conversions.Velocity_Of_Water_In_a_Pipe1(2, 100), 9)
+        Assert.Equal(530.5, Conversions.Velocity_Of_Water_In_a_Pipe1(2, 100), 9)
         Assert.Equal(10.2, Conversions.Velocity_Of_Water_In_a_Pipe2(2, 100), 9)
     End Sub
 
