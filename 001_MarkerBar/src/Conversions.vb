@@ -93,7 +93,7 @@ Public Class Conversions
         ' arithmetic. 273.15 as a Single is about 273.149994, so Kelvin to Fahrenheit gives about
         ' 31.99999 rather than 32. Results here are not rounded, unlike the other converters.
         ' Worked: 100 Celsius to Fahrenheit is 100 * 1.8 + 32 = 212.
-        Dim _Return As Double = 0f
+        Dim _Return As Double = 0
 
         ' All twelve cross pairs have a block, so 0 comes back only for the same unit twice or an
         ' unset enum.
@@ -198,11 +198,9 @@ Public Class Conversions
         ' Sizes from this bound up are reported in EB. The largest Long,
         ' 9,223,372,036,854,775,807, divided by 1024 ^ 6 is about 8.0, so EB is the last unit this
         ' method can reach.
-        Dim PB As Long = 1152921504606847000
+        Dim PB As Long = 1024L * 1024 * 1024 * 1024 * 1024 * 1024
 
         Dim vsize As Double = 0
-        Dim strval As String = ""
-        Dim strtokens As Char() = {"0"c, "."c}
 
         ' Negative sizes also land in this branch. A size of exactly -1 divides to -1, which
         ' equals the error value, so it returns Nothing. Other negatives return text such as "-5
@@ -212,7 +210,6 @@ Public Class Conversions
             If vsize = -1 Then
                 Return Nothing
             Else
-                strval = Format(SizeInBytes, "Standard").TrimEnd(strtokens)
                 ' Concatenation formats the Double with the current culture, so the decimal
                 ' separator can differ between machines. Every unit label carries a trailing space
                 ' that callers receive as part of the string.
@@ -223,7 +220,6 @@ Public Class Conversions
             If vsize = -1 Then
                 Return Nothing
             Else
-                strval = Format(SizeInBytes, "Standard").TrimEnd(strtokens)
                 ' Whole-number rounding uses the half-to-even default of Math.Round. 1,536 bytes
                 ' is 1.5 KB and shows as "2 KB ", and 2,560 bytes is 2.5 KB and also shows as "2
                 ' KB ".
@@ -234,7 +230,6 @@ Public Class Conversions
             If vsize = -1 Then
                 Return Nothing
             Else
-                strval = Format(SizeInBytes, "Standard").TrimEnd(strtokens)
                 ' From MB upward one decimal place is kept, so 1,572,864 bytes is exactly 1.5 MB
                 ' and shows as "1.5 MB ".
                 Return Math.Round(vsize, 1) & " MB "
@@ -244,7 +239,6 @@ Public Class Conversions
             If vsize = -1 Then
                 Return Nothing
             Else
-                strval = Format(SizeInBytes, "Standard").TrimEnd(strtokens)
                 Return Math.Round(vsize, 1) & " GB "
             End If
         ElseIf (SizeInBytes >= GB And SizeInBytes < TB) Then
@@ -252,7 +246,6 @@ Public Class Conversions
             If vsize = -1 Then
                 Return Nothing
             Else
-                strval = Format(SizeInBytes, "Standard").TrimEnd(strtokens)
                 Return Math.Round(vsize, 1) & " TB "
             End If
         ElseIf (SizeInBytes >= TB And SizeInBytes < PB) Then
@@ -260,7 +253,6 @@ Public Class Conversions
             If vsize = -1 Then
                 Return Nothing
             Else
-                strval = Format(SizeInBytes, "Standard").TrimEnd(strtokens)
                 Return Math.Round(vsize, 1) & " PB "
             End If
         ElseIf (SizeInBytes >= PB) Then
@@ -268,7 +260,6 @@ Public Class Conversions
             If vsize = -1 Then
                 Return Nothing
             Else
-                strval = Format(SizeInBytes, "Standard").TrimEnd(strtokens)
                 Return Math.Round(vsize, 1) & " EB "
             End If
         End If
