@@ -3,8 +3,8 @@ Imports System.Text
 Imports System.Net.NetworkInformation
 Public Module Ping_Host
     Private TTL As Integer = 128
-    Private Fragment As Boolean = False
-    Private bufferSize As String = "bbbbbbbbbbbbbbbbbbbbbbbbbbbbbbbb"
+    Private DontFragment As Boolean = False
+    Private bufferData As String = "bbbbbbbbbbbbbbbbbbbbbbbbbbbbbbbb"
     Public ReplyAddress, ReplyRoundtripTime, ReplyTTL, ReplyBuffer, PingError As String
 
     Public Function PingHost(ByRef Host_Name As String, ByRef Time_Out As Integer) As String
@@ -14,12 +14,10 @@ Public Module Ping_Host
             Dim Reply As String = ""
             PingError = ""
             options.Ttl = TTL
-            options.DontFragment = Fragment
+            options.DontFragment = DontFragment
 
-            Dim data As String = bufferSize
-            Dim buffer As Byte() = System.Text.Encoding.ASCII.GetBytes(data)
-            Dim timeout As Integer = Time_Out
-            Dim pingResult As PingReply = pinger.Send(Host_Name, timeout, buffer, options)
+            Dim buffer As Byte() = System.Text.Encoding.ASCII.GetBytes(bufferData)
+            Dim pingResult As PingReply = pinger.Send(Host_Name, Time_Out, buffer, options)
             pinger.Dispose()
 
             If (pingResult.Status = IPStatus.Success) Then
