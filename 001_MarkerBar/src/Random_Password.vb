@@ -5,8 +5,8 @@ Public Module Random_Password
         Dim i As Integer
 
         ' Declaraciones 
-        Dim rndByte() As Byte = New Byte((length - 1)) {}
-        Dim resChars() As Char = New Char((length - 1)) {}
+        Dim rndByte() As Byte = New Byte(length - 1) {}
+        Dim resChars() As Char = New Char(length - 1) {}
         Dim nonAlphaNumericArray() As Char = "!@@$%^^*()_-+=[{]};:>|./?".ToCharArray()
         Dim rng As System.Security.Cryptography.RNGCryptoServiceProvider = New System.Security.Cryptography.RNGCryptoServiceProvider
 
@@ -18,13 +18,13 @@ Public Module Random_Password
             Dim rndByteValue As Integer = rndByte(i) Mod 87
 
             If rndByteValue < 10 Then
-                resChars(i) = Convert.ToChar(Convert.ToUInt16((48 + rndByteValue)))
+                resChars(i) = Convert.ToChar(48 + rndByteValue)
             ElseIf rndByteValue < 36 Then
-                resChars(i) = Convert.ToChar(Convert.ToUInt16((65 + rndByteValue) - 10))
+                resChars(i) = Convert.ToChar(65 + rndByteValue - 10)
             ElseIf rndByteValue < 62 Then
-                resChars(i) = Convert.ToChar(Convert.ToUInt16((97 + rndByteValue) - 36))
+                resChars(i) = Convert.ToChar(97 + rndByteValue - 36)
             Else
-                resChars(i) = nonAlphaNumericArray((rndByteValue - 62))
+                resChars(i) = nonAlphaNumericArray(rndByteValue - 62)
                 nonAlphaNumericChars += 1
             End If
         Next
