@@ -145,10 +145,10 @@ Partial Public Class MarkerBar
                         BarValue.Height = ((Val - Min) * xScale)
                     End If
 
-                    ' Colour is chosen after the length is set; AutoFillBarColor1 compares values,
+                    ' Colour is chosen after the length is set; AutoFillBarColor compares values,
                     ' not the drawn length.
                     If mBarAutoFill Then
-                        AutoFillBarColor1()
+                        AutoFillBarColor()
                     End If
                 Else
                     Dim xScale As Double = (ActualWidth) / (Max - Min)
@@ -200,7 +200,7 @@ Partial Public Class MarkerBar
                     End If
 
                     If mBarAutoFill Then
-                        AutoFillBarColor1()
+                        AutoFillBarColor()
                     End If
                 End If
             Else
@@ -256,7 +256,7 @@ Partial Public Class MarkerBar
                     End If
 
                     If mBarAutoFill Then
-                        AutoFillBarColor1()
+                        AutoFillBarColor()
                     End If
                 Else
                     Dim xScale As Double = (ActualWidth) / (Max - Min)
@@ -310,13 +310,13 @@ Partial Public Class MarkerBar
                     End If
 
                     If mBarAutoFill Then
-                        AutoFillBarColor1()
+                        AutoFillBarColor()
                     End If
                 End If
             End If
 
         Catch ex As Exception
-            ' A failure here shows the full exception text and also stops AutoFillBarColor1 from
+            ' A failure here shows the full exception text and also stops AutoFillBarColor from
             ' running.
             MsgBox(ex.ToString(), MsgBoxStyle.Critical)
         End Try
@@ -335,7 +335,7 @@ Partial Public Class MarkerBar
     ''' the test matches Val &gt;= marker value while ActualHeight is above 0; at 0 every shown
     ''' marker passes.
     ''' </summary>
-    Private Sub AutoFillBarColor1()
+    Private Sub AutoFillBarColor()
         Try
             Dim xScale As Double = (ActualHeight) / (Max - Min)
             If mBarMarker1Show And ((Val - Min) * xScale) >= ((mBarMarker1Value - Min) * xScale) Then
@@ -596,14 +596,14 @@ Partial Public Class MarkerBar
     Public Property BarDirection As Direction
         Get
             If mBarDirection = False Then
-                Return 0
+                Return Direction.Normal
             Else
-                Return 1
+                Return Direction.Reverse
             End If
         End Get
         Set(Value As Direction)
             ' Normal (0) is False, and any other value counts as Reverse.
-            If Value = 0 Then
+            If Value = Direction.Normal Then
                 mBarDirection = False
             Else
                 mBarDirection = True
@@ -888,21 +888,21 @@ Partial Public Class MarkerBar
         Get
             ' Only one flag is set at a time, so the first true flag gives the style number.
             If mBarStyle1 Then
-                Return 1
+                Return SetStyle.BarStyle1
             ElseIf mBarStyle2 Then
-                Return 2
+                Return SetStyle.BarStyle2
             ElseIf mBarStyle3 Then
-                Return 3
+                Return SetStyle.BarStyle3
             ElseIf mBarStyle4 Then
-                Return 4
+                Return SetStyle.BarStyle4
             ElseIf mBarStyle5 Then
-                Return 5
+                Return SetStyle.BarStyle5
             ElseIf mBarStyle6 Then
-                Return 6
+                Return SetStyle.BarStyle6
             ElseIf mBarStyle7 Then
-                Return 7
+                Return SetStyle.BarStyle7
             Else
-                Return 0
+                Return SetStyle.None
             End If
         End Get
         Set(Value As SetStyle)
@@ -915,7 +915,7 @@ Partial Public Class MarkerBar
             mBarStyle6 = False
             mBarStyle7 = False
             ' Values outside 1 to 7 leave all flags False, which is the same as None.
-            If Value = 0 Then
+            If Value = SetStyle.None Then
                 mBarStyle1 = False
                 mBarStyle2 = False
                 mBarStyle3 = False
@@ -923,19 +923,19 @@ Partial Public Class MarkerBar
                 mBarStyle5 = False
                 mBarStyle6 = False
                 mBarStyle7 = False
-            ElseIf Value = 1 Then
+            ElseIf Value = SetStyle.BarStyle1 Then
                 mBarStyle1 = True
-            ElseIf Value = 2 Then
+            ElseIf Value = SetStyle.BarStyle2 Then
                 mBarStyle2 = True
-            ElseIf Value = 3 Then
+            ElseIf Value = SetStyle.BarStyle3 Then
                 mBarStyle3 = True
-            ElseIf Value = 4 Then
+            ElseIf Value = SetStyle.BarStyle4 Then
                 mBarStyle4 = True
-            ElseIf Value = 5 Then
+            ElseIf Value = SetStyle.BarStyle5 Then
                 mBarStyle5 = True
-            ElseIf Value = 6 Then
+            ElseIf Value = SetStyle.BarStyle6 Then
                 mBarStyle6 = True
-            ElseIf Value = 7 Then
+            ElseIf Value = SetStyle.BarStyle7 Then
                 mBarStyle7 = True
             End If
             'reset the style
@@ -965,7 +965,7 @@ Partial Public Class MarkerBar
                 ' 300 control gives a 70 x 310 bitmap at the default 96 dpi and 140 x 620 at 192.
                 ' SaveRTBAsPNG writes PNG-encoded bytes; the dialog only sets the file name and
                 ' extension.
-                Dim bmp As New RenderTargetBitmap((Me.RenderSize.Width + 10I) * dpi / 96, (Me.RenderSize.Height + 10I) * dpi / 96, dpi, dpi, PixelFormats.Pbgra32)
+                Dim bmp As New RenderTargetBitmap((Me.RenderSize.Width + 10) * dpi / 96, (Me.RenderSize.Height + 10) * dpi / 96, dpi, dpi, PixelFormats.Pbgra32)
                 bmp.Render(Me)
                 SaveRTBAsPNG(bmp, filename)
             End If
@@ -975,7 +975,7 @@ Partial Public Class MarkerBar
     End Sub
     Public Sub SaveAsBMP(filename As String, Optional ByVal dpi As Integer = 96)
         Try
-            Dim bmp As New RenderTargetBitmap((Me.RenderSize.Width + 10I) * dpi / 96, (Me.RenderSize.Height + 10I) * dpi / 96, dpi, dpi, PixelFormats.Pbgra32)
+            Dim bmp As New RenderTargetBitmap((Me.RenderSize.Width + 10) * dpi / 96, (Me.RenderSize.Height + 10) * dpi / 96, dpi, dpi, PixelFormats.Pbgra32)
             bmp.Render(Me)
             SaveRTBAsPNG(bmp, filename)
         Catch ex As Exception
@@ -1528,20 +1528,20 @@ Partial Public Class MarkerBar
     End Sub
     Private Sub Bar_MouseLeave(sender As Object, e As Input.MouseEventArgs)
         If CBarHoverStyle Then
-            Dim clickedRect = (TryCast(sender, Rectangle))
+            Dim hoveredRect = TryCast(sender, Rectangle)
             ' This clears any style on the bar, whichever way it was set.
-            clickedRect.Style = Nothing
+            hoveredRect.Style = Nothing
         End If
     End Sub
     Private Sub Bar_MouseEnter(sender As Object, e As Input.MouseEventArgs)
         If CBarHoverStyle Then
-            Dim clickedRect = (TryCast(sender, Rectangle))
+            Dim hoveredRect = TryCast(sender, Rectangle)
             Dim r1Sty As Style = TryCast(TryFindResource("R1Template6"), Style)
             ' Fill and Stroke are set locally on each bar, and local values outrank style setters,
             ' so the hover style only changes properties the bar does not set itself.
             ' TryFindResource returns Nothing when the key is missing, which leaves the bar
             ' unstyled.
-            clickedRect.Style = r1Sty
+            hoveredRect.Style = r1Sty
         End If
     End Sub
     Private Sub SetBarEvents(ByVal rect As Rectangle)
@@ -1557,7 +1557,7 @@ Partial Public Class MarkerBar
     Public Shared Event ChartBarValue(Value As String)
     Private Sub Bar_MouseLeftButtonDown(sender As Object, e As Input.MouseEventArgs)
         If CBarClickEvent Then
-            Dim clickedRect = (TryCast(sender, Rectangle))
+            Dim clickedRect = TryCast(sender, Rectangle)
             ' ChartBarValue is Shared, so a handler receives clicks from every MarkerBar instance.
             ' The payload is the bar's Tag, its name and value.
             RaiseEvent ChartBarValue(clickedRect.Tag)
@@ -1632,21 +1632,21 @@ Partial Public Class MarkerBar
                 G2.Children.Add(recLegendBox)
             End If
             'legend title
-            Dim LengendTitle As New TextBlock
-            If Not LengendTitle.IsVisible Then
-                LengendTitle.Text = CChartLegendText
-                LengendTitle.FontSize = CChartTitleSize
-                LengendTitle.FontFamily = CChartTitleFont
-                LengendTitle.Foreground = CChartGridLineColor
+            Dim LegendTitle As New TextBlock
+            If Not LegendTitle.IsVisible Then
+                LegendTitle.Text = CChartLegendText
+                LegendTitle.FontSize = CChartTitleSize
+                LegendTitle.FontFamily = CChartTitleFont
+                LegendTitle.Foreground = CChartGridLineColor
 
-                LengendTitle.HorizontalAlignment = HorizontalAlignment.Stretch
-                LengendTitle.VerticalAlignment = VerticalAlignment.Top
-                LengendTitle.TextAlignment = TextAlignment.Center
+                LegendTitle.HorizontalAlignment = HorizontalAlignment.Stretch
+                LegendTitle.VerticalAlignment = VerticalAlignment.Top
+                LegendTitle.TextAlignment = TextAlignment.Center
                 ' The title starts at the right plot edge, 15 px above the top of the box, so the
                 ' centred text spans the legend area.
-                LengendTitle.Margin = New Thickness(G2.ActualWidth - rightMargin, topMargin - 15, 10, bottomMargin)
+                LegendTitle.Margin = New Thickness(G2.ActualWidth - rightMargin, topMargin - 15, 10, bottomMargin)
 
-                G2.Children.Add(LengendTitle)
+                G2.Children.Add(LegendTitle)
             End If
 
             Dim newMarkerTopRec As Integer = 0
@@ -1894,12 +1894,10 @@ Partial Public Class MarkerBar
         End Get
         Set(ByVal value As Double)
             CRotate = value
-            Dim myRotateTransform As RotateTransform
-            myRotateTransform = New RotateTransform(CRotate)
             ' LayoutTransform takes part in layout, so at 90 or -90 the grid's width and height
             ' swap inside the control. The label code counter-rotates text only for exactly 90 and
             ' -90.
-            G1.LayoutTransform = myRotateTransform
+            G1.LayoutTransform = New RotateTransform(CRotate)
             RunOnDesign()
         End Set
     End Property
